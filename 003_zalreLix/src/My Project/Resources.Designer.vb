@@ -1,0 +1,24 @@
+Namespace My.Resources
+    ''' <summary>
+    ''' Reads the pictures in My Project\Resources.resx.
+    ''' </summary>
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
+    Friend Module Resources
+        Private resourceMan As Global.System.Resources.ResourceManager
+
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If resourceMan Is Nothing Then
+                    resourceMan = New Global.System.Resources.ResourceManager("zalreLix.Resources", GetType(Resources).Assembly)
+                End If
+                Return resourceMan
+            End Get
+        End Property
+
+        Friend ReadOnly Property zalrelix() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("zalrelix"), System.Drawing.Bitmap)
+            End Get
+        End Property
+    End Module
+End Namespace
