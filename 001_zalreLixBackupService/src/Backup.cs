@@ -43,7 +43,7 @@ namespace zalreLix.Backup.Service
                 // The file must start with a backup element that has the computername,
                 // serveraddress, username and password attributes. It is followed by ftpserver and
                 // directories start elements, with one text node per local folder.
-                System.Xml.XmlTextReader xrBackup = new System.Xml.XmlTextReader(Path.Combine(Application.StartupPath, "backup.xml"));
+                System.Xml.XmlTextReader xrBackup = new System.Xml.XmlTextReader(Path.Combine(Path.GetDirectoryName(typeof(Backup).Assembly.Location), "backup.xml"));
                 xrBackup.XmlResolver = null;
                 // The attributes are read after ReadStartElement has moved past the backup
                 // element. The reader must stay in this order for MoveToAttribute to find them.

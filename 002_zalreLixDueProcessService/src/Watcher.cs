@@ -53,7 +53,7 @@ namespace zalreLix.DueProcess.Service {
         public Watcher() {
             blnRegistered = false;
             // Collapses a doubled backslash produced when the startup path already ends in one.
-            strConfigFilename = (System.Windows.Forms.Application.StartupPath + "\\setup.cfg").Replace("\\\\", "\\");
+            strConfigFilename = (Path.GetDirectoryName(typeof(Watcher).Assembly.Location) + "\\setup.cfg").Replace("\\\\", "\\");
             tmrStartTimer = new System.Timers.Timer(5000);
             tmrStartTimer.AutoReset = false;
             tmrStartTimer.Enabled = true;
