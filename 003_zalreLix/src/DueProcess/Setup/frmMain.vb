@@ -66,13 +66,13 @@ Public Class frmMain
         PriorityClass
     End Enum
 
-    Private dtProcesses, dtPriorities As DataTable
+    Private dtProcesses As New DataTable, dtPriorities As New DataTable
     Private WithEvents tmrTimer As System.Timers.Timer
     Private dtLast As DateTime
     Private intPID As Integer
     Private strPriorityFilename As String
     Private blnRegistered As Boolean
-    Private strConfigFilename As String
+    Private strConfigFilename As String = IO.Path.Combine(Application.StartupPath, "setup.cfg")
     Private sdProcessesSort, sdPrioritiesSort As SortData
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
