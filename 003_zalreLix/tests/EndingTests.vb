@@ -29,6 +29,16 @@ Public Class EndingTests
     End Sub
 
     <Fact>
+    Public Sub BackupCancelAndFileExitEndWithoutSaving()
+        Dim strSettings = Path.Combine(Application.StartupPath, "backup.xml")
+        File.Delete(strSettings)
+
+        Assert.True(EndWith(Run(Application.StartupPath, ""), "Backup Setup", "Escape"))
+        Assert.True(EndWith(Run(Application.StartupPath, ""), "Backup Setup", "alt+f x"))
+        Assert.False(File.Exists(strSettings))
+    End Sub
+
+    <Fact>
     Public Sub DueProcessExitSavesAndEnds()
         Dim strSettings = Path.Combine(Application.StartupPath, "setup.cfg")
         File.Delete(strSettings)
