@@ -13,7 +13,7 @@ Public Class BackupSetupTests
     End Sub
 
     Public Overrides Sub Dispose()
-        frm.Dispose()
+        Discard(frm)
         File.Delete(strSettings)
         MyBase.Dispose()
     End Sub
@@ -32,23 +32,7 @@ Public Class BackupSetupTests
         Assert.Equal({"PC1", "127.0.0.1", "user", "secret"}, {frm.txtComputerName.Text, frm.txtServerName.Text, frm.txtUsername.Text, frm.txtPassword.Text})
         Assert.Equal({"/tmp/a", "/tmp/b"}, frm.lstDirectories.Items.Cast(Of String)())
         Assert.True(frm.mnuHelpRegister.Available)
-        Dim prcService As Process = Nothing
-        For intTry As Integer = 1 To 40
-            Threading.Thread.Sleep(500)
-            Try
-                prcService = Process.GetProcessById(CInt(File.ReadAllText(strLocks(0))))
-                Exit For
-            Catch ex As Exception
-            End Try
-        Next
-        Assert.NotNull(prcService)
-        ' mono-service removes its lock file when it stops.
-        Process.Start("kill", "-TERM " & prcService.Id).WaitForExit()
-        For intTry As Integer = 1 To 40
-            If Not File.Exists(strLocks(0)) Then Exit For
-            Threading.Thread.Sleep(500)
-        Next
-        Assert.False(File.Exists(strLocks(0)))
+        Assert.True(StopStarted(0))
     End Sub
 
     <Fact>

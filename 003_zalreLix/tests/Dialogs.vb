@@ -5,6 +5,8 @@ Imports System.Reflection
 ''' is recorded as "title: text" and handed to the next step, which answers it.
 ''' </summary>
 Module Dialogs
+    Private answered As New List(Of Form)
+
     Public Function Answer(ByVal act As Action, ByVal ParamArray steps() As Action(Of Form)) As List(Of String)
         Dim seen As New List(Of String)
         Dim handled As New HashSet(Of Form)
@@ -23,6 +25,7 @@ Module Dialogs
         tick = Sub(sender, e)
                    For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
                        If frm.Modal AndAlso frm.Visible AndAlso handled.Add(frm) Then
+                           answered.Add(frm)
                            Dim fld = frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                            seen.Add(frm.Text & ": " & If(fld Is Nothing, "", CStr(fld.GetValue(frm))))
                            watch()
@@ -67,6 +70,17 @@ Module Dialogs
             tsItems = tsiItem.DropDownItems
         Next
         tsiItem.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Disposes a window after the dialogs that were answered while it was open. The program
+    ''' leaves those to the finalizer, where Mono lays out their owner and fails once the owner
+    ''' is disposed.
+    ''' </summary>
+    Public Sub Discard(ByVal frm As Form)
+        answered.ForEach(Sub(dlg) dlg.Dispose())
+        answered.Clear()
+        frm.Dispose()
     End Sub
 
     ''' <summary>

@@ -16,7 +16,7 @@ Public Class DueProcessSetupTests
     End Sub
 
     Public Overrides Sub Dispose()
-        frm.Dispose()
+        Discard(frm)
         prcStarted.Where(Function(p) Not p.HasExited).ToList().ForEach(Sub(p) p.Kill())
         File.Delete(strSettings)
         MyBase.Dispose()
@@ -94,14 +94,7 @@ Public Class DueProcessSetupTests
         Assert.Contains(Process.GetCurrentProcess().Id, Pids())
         Assert.Contains(prcLater.Id, Pids())
         Assert.True(frm.mnuHelpRegister.Available)
-        Dim intService = CInt(File.ReadAllText(strLocks(1)))
-        Assert.False(Process.GetProcessById(intService).HasExited)
-        Process.Start("kill", "-TERM " & intService).WaitForExit()
-        For intTry As Integer = 1 To 40
-            If Not File.Exists(strLocks(1)) Then Exit For
-            Threading.Thread.Sleep(500)
-        Next
-        Assert.False(File.Exists(strLocks(1)))
+        Assert.True(StopStarted(1))
     End Sub
 
     <Fact>

@@ -54,6 +54,29 @@ Public MustInherit Class ServicesRunning
         Next
     End Sub
 
+    ''' <summary>
+    ''' Waits for the service whose lock this is to run, stops it as kill -TERM does and returns
+    ''' whether it ran and has stopped: mono-service removes its lock file as it stops.
+    ''' </summary>
+    Protected Function StopStarted(ByVal intLock As Integer) As Boolean
+        Dim intService As Integer = 0
+        For intTry As Integer = 1 To 40
+            Try
+                intService = Process.GetProcessById(CInt(File.ReadAllText(strLocks(intLock)))).Id
+                Exit For
+            Catch ex As Exception
+                Threading.Thread.Sleep(500)
+            End Try
+        Next
+        If intService = 0 Then Return False
+        Process.Start("kill", "-TERM " & intService).WaitForExit()
+        For intTry As Integer = 1 To 40
+            If Not File.Exists(strLocks(intLock)) Then Return True
+            Threading.Thread.Sleep(500)
+        Next
+        Return False
+    End Function
+
     Public Overridable Sub Dispose() Implements IDisposable.Dispose
         For intLock As Integer = 0 To 1
             If strFormer(intLock) Is Nothing Then File.Delete(strLocks(intLock)) Else File.WriteAllText(strLocks(intLock), strFormer(intLock))
