@@ -32,6 +32,8 @@ namespace zalreLix.Backup.Service.Tests
             prcServer.Kill();
             prcServer.WaitForExit();
             File.Delete(strSettings);
+            Directory.Delete(strLocal, true);
+            Directory.Delete(strRemote, true);
         }
 
         private string Folder(string strName, int intFiles)

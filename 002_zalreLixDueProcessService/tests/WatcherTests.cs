@@ -18,6 +18,7 @@ namespace zalreLix.DueProcess.Service.Tests {
 
         public void Dispose() {
             File.Delete(strSettings);
+            Directory.Delete(strFolder, true);
         }
 
         /// <summary>

@@ -19,6 +19,7 @@ Public Class DueProcessSetupTests
         Discard(frm)
         prcStarted.Where(Function(p) Not p.HasExited).ToList().ForEach(Sub(p) p.Kill())
         File.Delete(strSettings)
+        Directory.Delete(strFolder, True)
         MyBase.Dispose()
     End Sub
 

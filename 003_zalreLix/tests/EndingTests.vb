@@ -14,6 +14,7 @@ Public Class EndingTests
         Dim prcSetup = Run(strFolder, "backup")
 
         Assert.True(EndWith(prcSetup, "Fatal Error", "Return"))
+        Directory.Delete(strFolder, True)
     End Sub
 
     <Fact>
