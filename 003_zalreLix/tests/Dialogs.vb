@@ -42,23 +42,12 @@ Module Dialogs
         Try
             act()
             ' Lets a window that the action opened without waiting show up and be answered.
-            For i As Integer = 1 To 10
-                Application.DoEvents()
-                Threading.Thread.Sleep(50)
-            Next
+            Pump(500)
         Finally
             timers.ForEach(Sub(tmr) tmr.Dispose())
         End Try
         Return seen
     End Function
-
-    Public Function Find(Of T As Control)(ByVal ctlParent As Control, ByVal strName As String) As T
-        Return CType(ctlParent.Controls.Find(strName, True)(0), T)
-    End Function
-
-    Public Sub Click(ByVal ctlParent As Control, ByVal strName As String)
-        Find(Of Button)(ctlParent, strName).PerformClick()
-    End Sub
 
     ''' <summary>
     ''' Clicks the menu item reached through the given texts, without their ampersands.
@@ -81,6 +70,16 @@ Module Dialogs
         answered.ForEach(Sub(dlg) dlg.Dispose())
         answered.Clear()
         frm.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Runs the window messages for about this long, as the program's own loop would.
+    ''' </summary>
+    Public Sub Pump(ByVal intMilliseconds As Integer)
+        For i As Integer = 1 To intMilliseconds \ 50
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Next
     End Sub
 
     ''' <summary>

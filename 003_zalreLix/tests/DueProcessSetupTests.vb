@@ -74,13 +74,6 @@ Public Class DueProcessSetupTests
         CType(fncPart("openSaveButton"), Button).PerformClick()
     End Sub
 
-    Private Sub Pump(ByVal intMilliseconds As Integer)
-        For i As Integer = 1 To intMilliseconds \ 50
-            Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        Next
-    End Sub
-
     <Fact>
     Public Sub OpenListsRunningProgramsLoadsOnePriorityUnregisteredAndStartsTheService()
         Settings(strFolder & "/one=64", strFolder & "/two=0")
