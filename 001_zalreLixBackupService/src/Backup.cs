@@ -35,18 +35,20 @@ namespace zalreLix.Backup.Service
             }
 
             r = null;
+            System.Xml.XmlTextReader xrBackup = null;
 
             try
             {
                 blnActive = true;
 
-                // The file must start with a backup element that has the computername,
-                // serveraddress, username and password attributes. It is followed by ftpserver and
-                // directories start elements, with one text node per local folder.
-                System.Xml.XmlTextReader xrBackup = new System.Xml.XmlTextReader(Path.Combine(Path.GetDirectoryName(typeof(Backup).Assembly.Location), "backup.xml"));
+                // The file must start with a backup element whose first child, ftpserver, has the
+                // computername, serveraddress, username and password attributes. It is followed by
+                // a directories start element, with one text node per local folder.
+                xrBackup = new System.Xml.XmlTextReader(Path.Combine(Path.GetDirectoryName(typeof(Backup).Assembly.Location), "backup.xml"));
                 xrBackup.XmlResolver = null;
                 // The attributes are read after ReadStartElement has moved past the backup
-                // element. The reader must stay in this order for MoveToAttribute to find them.
+                // element onto ftpserver. The reader must stay in this order for MoveToAttribute to
+                // find them.
                 xrBackup.ReadStartElement("backup");
 
                 if (xrBackup.MoveToAttribute("computername"))
@@ -127,6 +129,10 @@ namespace zalreLix.Backup.Service
             }
             catch (Exception)
             {
+                if (xrBackup != null)
+                {
+                    xrBackup.Close();
+                }
             }
 
             try
@@ -137,12 +143,14 @@ namespace zalreLix.Backup.Service
                 }
                 ftpBackup = null;
 
-                // blnActive is cleared only here, after the connection is closed. Finish waits on
-                // this flag.
+                // blnActive is cleared here, after the connection is closed, or below if closing
+                // fails. Finish waits on this flag.
                 blnActive = false;
             }
             catch (Exception)
             {
+                ftpBackup = null;
+                blnActive = false;
             }
         }
 
@@ -202,7 +210,7 @@ namespace zalreLix.Backup.Service
                         {
                             // Opening and closing the file checks that it can be read. Files that
                             // are locked or denied are skipped and not counted.
-                            fsTest = new FileStream(strCurFile, FileMode.Open);
+                            fsTest = new FileStream(strCurFile, FileMode.Open, FileAccess.Read);
                             fsTest.Close();
                         }
                         catch (Exception)
@@ -245,7 +253,8 @@ namespace zalreLix.Backup.Service
                                 {
                                     ftpBackup.CloseConnection();
                                     ftpBackup.Login();
-                                    ftpBackup.DeleteFile(strCurFile);
+                                    ftpBackup.ChangeDirectory(strFTPDir);
+                                    ftpBackup.DeleteFile(Path.GetFileName(strCurFile));
                                 }
                             }
                             else
@@ -276,7 +285,8 @@ namespace zalreLix.Backup.Service
                                     {
                                         ftpBackup.CloseConnection();
                                         ftpBackup.Login();
-                                        ftpBackup.DeleteFile(strCurFile);
+                                        ftpBackup.ChangeDirectory(strFTPDir);
+                                        ftpBackup.DeleteFile(Path.GetFileName(strCurFile));
                                     }
                                 }
 
@@ -355,6 +365,7 @@ namespace zalreLix.Backup.Service
                     try
                     {
                         strFTPList = ftpBackup.GetDirList("");
+                        blnSuccess = false;
                     }
                     catch (Exception e)
                     {
@@ -377,8 +388,9 @@ namespace zalreLix.Backup.Service
                     }
 
                     // The line is split into at most nine fields, so the ninth keeps any spaces in
-                    // the name. Lines that do not give exactly nine fields are ignored.
-                    strFTPTokens = strFTPList[lngCount].Replace("\r", "").Replace("\n", "").Split(new string[] { " " }, 9, StringSplitOptions.None);
+                    // the name; the spaces that pad the columns make no fields. Lines that do not
+                    // give exactly nine fields are ignored.
+                    strFTPTokens = strFTPList[lngCount].Replace("\r", "").Replace("\n", "").Split(new string[] { " " }, 9, StringSplitOptions.RemoveEmptyEntries);
 
                     if (Information.UBound(strFTPTokens, 1) == 8)
                     {
@@ -414,7 +426,7 @@ namespace zalreLix.Backup.Service
         /// <summary>
         /// Makes strInDir current on the server and creates it if needed. When creation fails, the
         /// parent path is made first, recursively, so "/PC1/C/Data" may first make "/PC1/C" and
-        /// "/PC1".
+        /// "/PC1". If the server still refuses it, the backup stops.
         /// </summary>
         private void ChangeDirectory(string strInDir)
         {
@@ -427,7 +439,7 @@ namespace zalreLix.Backup.Service
                         return;
                     }
 
-                    while (!ftpBackup.CreateDirectory(strInDir))
+                    if (!ftpBackup.CreateDirectory(strInDir))
                     {
                         if (blnStop)
                         {
@@ -435,6 +447,13 @@ namespace zalreLix.Backup.Service
                         }
 
                         ChangeDirectory(Strings.Left(strInDir, Strings.InStrRev(strInDir, "/", -1, CompareMethod.Binary) - 1));
+
+                        // With the parent made, a second refusal is final: the backup stops rather
+                        // than upload into another folder.
+                        if (!ftpBackup.CreateDirectory(strInDir))
+                        {
+                            blnStop = true;
+                        }
                     }
                 }
             }

@@ -70,11 +70,15 @@ namespace zalreLix.Backup.Service.Tests
             Settings(strFirst, strSecond);
             BackupService bsService = new BackupService();
 
-            bsService.GetType().GetMethod("OnStart", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(bsService, new object[] { new string[0] });
-
-            for (int intTry = 0; intTry < 40 && !File.Exists(Remote(strSecond + "/file0.txt")); intTry++)
+            // Another program reads one of the files meanwhile.
+            using (new FileStream(Path.Combine(strSecond, "file0.txt"), FileMode.Open, FileAccess.Read, FileShare.Read))
             {
-                Thread.Sleep(500);
+                bsService.GetType().GetMethod("OnStart", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(bsService, new object[] { new string[0] });
+
+                for (int intTry = 0; intTry < 40 && !File.Exists(Remote(strSecond + "/file0.txt")); intTry++)
+                {
+                    Thread.Sleep(500);
+                }
             }
             bsService.GetType().GetMethod("OnStop", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(bsService, null);
             Assert.Equal("first 1", File.ReadAllText(Remote(strFirst + "/file1.txt")));
@@ -105,6 +109,20 @@ namespace zalreLix.Backup.Service.Tests
             Assert.Equal("mark 0", File.ReadAllText(Remote(strFolder + "/file0.txt")));
             Assert.Equal("data 1", File.ReadAllText(Remote(strFolder + "/file1.txt")));
             Assert.Equal("changed", File.ReadAllText(Remote(strFolder + "/file2.txt")));
+        }
+
+        [Fact]
+        public void StopsWhenTheServerRefusesToCreateAFolder()
+        {
+            // A file on the server stands where the computer's folder would go.
+            File.WriteAllText(Path.Combine(strRemote, "PC1"), "");
+            Settings(Folder("refused", 1));
+            Thread thrBackup = new Thread(new Backup().Start) { IsBackground = true };
+
+            thrBackup.Start();
+
+            Assert.True(thrBackup.Join(20000));
+            Assert.Equal(new[] { Path.Combine(strRemote, "PC1") }, Directory.GetFileSystemEntries(strRemote));
         }
 
         [Fact]
