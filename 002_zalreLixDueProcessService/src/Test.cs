@@ -5,7 +5,7 @@ namespace zalreLix.DueProcess.Service {
         public static void Main() {
             // The watcher runs from its own timers, so Main only has to keep the process alive.
             Watcher wtchTest = new Watcher();
-            Thread.Sleep(int.MaxValue);
+            Thread.Sleep(Timeout.Infinite);
         }
     }
 }

@@ -60,10 +60,16 @@ namespace zalreLix.DueProcess.Service {
         }
 
         /// <summary>
-        /// Runs once, five seconds after construction, because AutoReset is false.
+        /// Runs once, five seconds after construction, because AutoReset is false, and not at all
+        /// once Close has run.
         /// </summary>
+        [MethodImpl(MethodImplOptions.Synchronized)]
         private void tmrStartTimer_Elapsed(object sender, System.Timers.ElapsedEventArgs e) {
             Process prcCurrent;
+
+            if (tmrStartTimer == null) {
+                return;
+            }
 
             prcCurrent = Process.GetCurrentProcess();
             prcCurrent.PriorityClass = ProcessPriorityClass.High;
@@ -80,18 +86,28 @@ namespace zalreLix.DueProcess.Service {
             objCommon = null;
         }
 
+        /// <summary>
+        /// Runs under the same lock as the timers' handlers, so a pass in progress finishes first
+        /// and none starts afterwards, even when Close comes within the first five seconds.
+        /// </summary>
+        [MethodImpl(MethodImplOptions.Synchronized)]
         public void Close() {
             // Waits for an in-progress pass to finish before the polling timer is torn down.
             while (blnActive) {
                 Thread.Sleep(0);
             }
 
-            tmrTimer.Enabled = false;
+            tmrStartTimer.Enabled = false;
+            tmrStartTimer = null;
+            if (tmrTimer != null) {
+                tmrTimer.Enabled = false;
+            }
             tmrTimer = null;
         }
 
+        [MethodImpl(MethodImplOptions.Synchronized)]
         private void tmrTimer_Elapsed(object sender, System.Timers.ElapsedEventArgs e) {
-            if (!File.Exists(strConfigFilename)) {
+            if (tmrTimer == null || !File.Exists(strConfigFilename)) {
                 return;
             }
 
@@ -152,6 +168,9 @@ namespace zalreLix.DueProcess.Service {
                         } catch (Exception) {
                         }
                     }
+                }
+                foreach (Process prcDispose in arrProcesses) {
+                    prcDispose.Dispose();
                 }
                 arrProcesses = null;
                 prcProcess = null;

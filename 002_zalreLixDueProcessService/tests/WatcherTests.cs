@@ -51,6 +51,13 @@ namespace zalreLix.DueProcess.Service.Tests {
             List("victim=0");
             DueProcessService dpsService = new DueProcessService();
 
+            // Stopped before its first pass, a service makes none.
+            Call(dpsService, "OnStart", new object[] { new string[0] });
+            Call(dpsService, "OnStop");
+            Thread.Sleep(11000);
+            Assert.False(prcVictim.HasExited);
+
+            dpsService = new DueProcessService();
             Call(dpsService, "OnStart", new object[] { new string[0] });
 
             Assert.True(WaitFor(() => prcVictim.HasExited));
