@@ -49,12 +49,12 @@ Public Class BackupSetupTests
         frm.tabSetup.SelectedTab = frm.tabDirectories
         Dim seen As New List(Of String)
 
-        For Each strFolder In {"/tmp/docs/work", "/tmp/docs/work/old", "/tmp/docs", "/tmp/other"}
+        For Each strFolder In {"/tmp/docs/work", "/tmp/docs/work/old", "/tmp/docs", "/tmp/docs/workshop", "/tmp/other"}
             frm.fbdOpen.SelectedPath = strFolder
             seen.AddRange(Answer(Sub() ClickMenu(frm.mnuMain.Items, "File", "Add Directory..."), Sub(f) f.DialogResult = DialogResult.OK))
         Next
 
-        Assert.Equal({"/tmp/docs/work", "/tmp/other"}, frm.lstDirectories.Items.Cast(Of String)())
+        Assert.Equal({"/tmp/docs/work", "/tmp/docs/workshop", "/tmp/other"}, frm.lstDirectories.Items.Cast(Of String)())
         Assert.Contains(seen, Function(s) s.Contains("already included under /tmp/docs/work."))
         Assert.Contains(seen, Function(s) s.Contains("includes the already selected directory /tmp/docs/work."))
     End Sub

@@ -78,6 +78,8 @@ Public Class DueProcessSetupTests
     Public Sub OpenListsRunningProgramsLoadsOnePriorityUnregisteredAndStartsTheService()
         Settings(strFolder & "/one=64", strFolder & "/two=0")
         File.Delete(strLocks(1))
+        ' Short-lived programs come and go meanwhile, some of them ending during a refresh.
+        prcStarted.Add(Process.Start("/bin/sh", "-c ""while :; do sleep 0.003; done"""))
 
         Dim seen = Answer(Sub() Open(frm))
         Dim prcLater = Run("later")

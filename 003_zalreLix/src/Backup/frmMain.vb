@@ -17,11 +17,13 @@ Namespace Backup
 
             CheckRegistration()
 
+            Dim xtr As XmlTextReader = Nothing
+
             Try
                 ' Read in current FTP settings
                 Dim sc As New StringCollection
 
-                Dim xtr As New XmlTextReader(IO.Path.Combine(Application.StartupPath, "backup.xml"))
+                xtr = New XmlTextReader(IO.Path.Combine(Application.StartupPath, "backup.xml"))
                 ' With no resolver, the settings file cannot pull in external entities or DTDs.
                 xtr.XmlResolver = Nothing
 
@@ -83,6 +85,8 @@ Namespace Backup
 
                 sc = Nothing
             Catch exError As Exception
+                ' A file that does not read to the end is let go, so Save can write it again.
+                If xtr IsNot Nothing Then xtr.Close()
             End Try
 
             Try
@@ -223,15 +227,16 @@ Namespace Backup
         Public Sub AddDirectory()
             If fbdOpen.ShowDialog() = DialogResult.OK Then
                 Dim strDir As String
+                Dim strSelected As String = fbdOpen.SelectedPath.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
 
                 For Each strDir In lstDirectories.Items
-                    ' The check is by substring, not by path, in both directions: picking
-                    ' C:\Docs\Work while C:\Docs is listed is refused, and so is picking C:\Docs
-                    ' while C:\Docs\Work is listed.
-                    If fbdOpen.SelectedPath.IndexOf(strDir) >= 0 Then
+                    ' The check is by path, in both directions, with each path ending in a
+                    ' separator: picking C:\Docs\Work while C:\Docs is listed is refused, and so is
+                    ' picking C:\Docs while C:\Docs\Work is listed, but C:\Docs2 is not.
+                    If strSelected.StartsWith(strDir.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar) Then
                         MsgBox("This directory is already included under " & strDir & "." & vbCrLf & vbCrLf & "Remove this directory to proceed.")
                         Exit Sub
-                    ElseIf strDir.IndexOf(fbdOpen.SelectedPath) >= 0 Then
+                    ElseIf (strDir.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar).StartsWith(strSelected) Then
                         MsgBox("This directory includes the already selected directory " & strDir & "." & vbCrLf & vbCrLf & "Remove this directory to proceed.")
                         Exit Sub
                     End If

@@ -115,6 +115,9 @@ Public Class frmMain
 
         ' Fetch data now
         Me.tmrTimer = New System.Timers.Timer(1000)
+        ' Ticks run on the window's own thread, so a refresh never changes the tables while the
+        ' lists draw or sort them.
+        Me.tmrTimer.SynchronizingObject = Me
         Me.tmrTimer.Enabled = False
         ' The first refresh records dtLast as the baseline, so CPU % is blank until the next tick.
         Me.RefreshData()
@@ -537,65 +540,71 @@ Public Class frmMain
             ' PIDs of 8 and below are never added to the table, so they never appear or get
             ' selected.
             If prcProcess.Id > 8 Then
-                sbdQuery = New System.Text.StringBuilder()
-                sbdQuery.Append("PID = ").Append(prcProcess.Id.ToString)
-                dtrRows = Me.dtProcesses.Select(sbdQuery.ToString)
-                sbdQuery = Nothing
+                ' A process that ends during the refresh, or that this user may not query, throws
+                ' here and is left out until a later refresh reads it.
+                Try
+                    sbdQuery = New System.Text.StringBuilder()
+                    sbdQuery.Append("PID = ").Append(prcProcess.Id.ToString)
+                    dtrRows = Me.dtProcesses.Select(sbdQuery.ToString)
+                    sbdQuery = Nothing
 
-                If dtrRows.Length = 0 Then
-                    ' Add row to table
-                    dtrRow = Me.dtProcesses.NewRow
-                    dtrRow.BeginEdit()
-                    dtrRow("PID") = prcProcess.Id
-                    ' There is no earlier sample to compare against yet, so the first reading is
-                    ' left blank.
-                    dtrRow("CPU") = DBNull.Value
-                    dtrRow("CPU Time") = prcProcess.TotalProcessorTime
-                    dtrRow("Priority") = prcProcess.BasePriority
-                    dtrRow("Priority Class") = prcProcess.PriorityClass
-                    dtrRow("Process") = prcProcess.ProcessName
-                    dtrRow("Updated") = True
-                    Try
-                        ' MainModule throws for processes this user cannot inspect. "n/a" marks
-                        ' those rows so later refreshes retry the lookup. The path is lower-cased
-                        ' to match the saved entries.
-                        dtrRow("Filename") = prcProcess.MainModule.FileName.Replace("\??\", "").ToLower
-                    Catch ex As System.Exception
-                        dtrRow("Filename") = "n/a"
-                    End Try
-                    dtrRow.EndEdit()
-                    Me.dtProcesses.Rows.Add(dtrRow)
-                    dtrRow = Nothing
-                Else
-                    ' Update row in table
-                    dtrRows(0).BeginEdit()
-                    ' CPU % is the growth in processor time divided by the wall time since the
-                    ' last refresh. Example: CPU Time went from 2.0 s to 2.5 s over a 1.0 s
-                    ' interval, giving 50.00. TotalProcessorTime counts all threads, so a
-                    ' multi-threaded process can exceed 100.
-                    dblCPU = 100 * (prcProcess.TotalProcessorTime.Subtract(CType(dtrRows(0)("CPU Time"), TimeSpan))).TotalSeconds / tspDiff.TotalSeconds
-                    dblCPU = Math.Round(dblCPU, 2)
-                    ' A process that used no CPU is stored as DBNull, so the column shows blank
-                    ' rather than 0.00.
-                    If dblCPU = 0 Then
-                        dtrRows(0)("CPU") = DBNull.Value
-                    Else
-                        dtrRows(0)("CPU") = dblCPU
-                    End If
-                    dtrRows(0)("CPU Time") = prcProcess.TotalProcessorTime
-                    dtrRows(0)("Priority") = prcProcess.BasePriority
-                    dtrRows(0)("Priority Class") = prcProcess.PriorityClass
-                    dtrRows(0)("Updated") = True
-                    If CType(dtrRows(0)("Filename"), String) = "n/a" Then
+                    If dtrRows.Length = 0 Then
+                        ' Add row to table
+                        dtrRow = Me.dtProcesses.NewRow
+                        dtrRow.BeginEdit()
+                        dtrRow("PID") = prcProcess.Id
+                        ' There is no earlier sample to compare against yet, so the first reading is
+                        ' left blank.
+                        dtrRow("CPU") = DBNull.Value
+                        dtrRow("CPU Time") = prcProcess.TotalProcessorTime
+                        dtrRow("Priority") = prcProcess.BasePriority
+                        dtrRow("Priority Class") = prcProcess.PriorityClass
+                        dtrRow("Process") = prcProcess.ProcessName
+                        dtrRow("Updated") = True
                         Try
-                            dtrRows(0)("Filename") = prcProcess.MainModule.FileName.Replace("\??\", "").ToLower
+                            ' MainModule throws for processes this user cannot inspect. "n/a" marks
+                            ' those rows so later refreshes retry the lookup. The path is lower-cased
+                            ' to match the saved entries.
+                            dtrRow("Filename") = prcProcess.MainModule.FileName.Replace("\??\", "").ToLower
                         Catch ex As System.Exception
+                            dtrRow("Filename") = "n/a"
                         End Try
+                        dtrRow.EndEdit()
+                        Me.dtProcesses.Rows.Add(dtrRow)
+                        dtrRow = Nothing
+                    Else
+                        ' Update row in table
+                        dtrRows(0).BeginEdit()
+                        ' CPU % is the growth in processor time divided by the wall time since the
+                        ' last refresh. Example: CPU Time went from 2.0 s to 2.5 s over a 1.0 s
+                        ' interval, giving 50.00. TotalProcessorTime counts all threads, so a
+                        ' multi-threaded process can exceed 100.
+                        dblCPU = 100 * (prcProcess.TotalProcessorTime.Subtract(CType(dtrRows(0)("CPU Time"), TimeSpan))).TotalSeconds / tspDiff.TotalSeconds
+                        dblCPU = Math.Round(dblCPU, 2)
+                        ' A process that used no CPU is stored as DBNull, so the column shows blank
+                        ' rather than 0.00.
+                        If dblCPU = 0 Then
+                            dtrRows(0)("CPU") = DBNull.Value
+                        Else
+                            dtrRows(0)("CPU") = dblCPU
+                        End If
+                        dtrRows(0)("CPU Time") = prcProcess.TotalProcessorTime
+                        dtrRows(0)("Priority") = prcProcess.BasePriority
+                        dtrRows(0)("Priority Class") = prcProcess.PriorityClass
+                        dtrRows(0)("Updated") = True
+                        If CType(dtrRows(0)("Filename"), String) = "n/a" Then
+                            Try
+                                dtrRows(0)("Filename") = prcProcess.MainModule.FileName.Replace("\??\", "").ToLower
+                            Catch ex As System.Exception
+                            End Try
+                        End If
+                        dtrRows(0).EndEdit()
                     End If
-                    dtrRows(0).EndEdit()
-                End If
-                dtrRows = Nothing
+                    dtrRows = Nothing
+                Catch ex As System.Exception
+                End Try
             End If
+            prcProcess.Dispose()
         Next prcProcess
 
         prcProcesses = Nothing
