@@ -230,13 +230,15 @@ Namespace Backup
                 Dim strSelected As String = fbdOpen.SelectedPath.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
 
                 For Each strDir In lstDirectories.Items
+                    Dim strListed As String = strDir.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
+
                     ' The check is by path, in both directions, with each path ending in a
                     ' separator: picking C:\Docs\Work while C:\Docs is listed is refused, and so is
                     ' picking C:\Docs while C:\Docs\Work is listed, but C:\Docs2 is not.
-                    If strSelected.StartsWith(strDir.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar) Then
+                    If strSelected.StartsWith(strListed) Then
                         MsgBox("This directory is already included under " & strDir & "." & vbCrLf & vbCrLf & "Remove this directory to proceed.")
                         Exit Sub
-                    ElseIf (strDir.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar).StartsWith(strSelected) Then
+                    ElseIf strListed.StartsWith(strSelected) Then
                         MsgBox("This directory includes the already selected directory " & strDir & "." & vbCrLf & vbCrLf & "Remove this directory to proceed.")
                         Exit Sub
                     End If
