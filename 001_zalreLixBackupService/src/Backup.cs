@@ -188,7 +188,7 @@ namespace zalreLix.Backup.Service
             bool blnSuccess;
             DateTime dtRemote;
             FileStream fsTest;
-            string strFTPDir = "/" + strComputerName + "/" + Strings.Replace(Strings.Replace(strInDir, ":", "", 1, -1, CompareMethod.Binary), "\\", "/", 1, -1, CompareMethod.Binary);
+            string strFTPDir = "/" + strComputerName + "/" + Strings.Replace(Strings.Replace(strInDir, ":", ""), "\\", "/");
 
             // The trailing slash is dropped before the remote folder is made current or created.
             ChangeDirectory(Strings.Mid(strFTPDir, 1, Strings.Len(strFTPDir) - 1));
@@ -224,7 +224,7 @@ namespace zalreLix.Backup.Service
                         {
                             // If the remote date can't be read, year 1 stays. Any local file then
                             // counts as newer and is uploaded.
-                            dtRemote = new DateTime(1, 1, 1);
+                            dtRemote = DateTime.MinValue;
 
                             if (blnStop)
                             {
@@ -342,7 +342,7 @@ namespace zalreLix.Backup.Service
                 bool blnSuccess;
                 int lngCount;
                 string strCurFile;
-                string strFTPDir = "/" + strComputerName + "/" + Strings.Replace(Strings.Replace(strInDir, ":", "", 1, -1, CompareMethod.Binary), "\\", "/", 1, -1, CompareMethod.Binary);
+                string strFTPDir = "/" + strComputerName + "/" + Strings.Replace(Strings.Replace(strInDir, ":", ""), "\\", "/");
                 string[] strFTPList = new string[0];
                 string[] strFTPTokens;
 
@@ -380,7 +380,7 @@ namespace zalreLix.Backup.Service
                     }
                 } while (blnSuccess);
 
-                for (lngCount = 0; lngCount <= Information.UBound(strFTPList, 1); lngCount++)
+                for (lngCount = 0; lngCount <= Information.UBound(strFTPList); lngCount++)
                 {
                     if (blnStop)
                     {
@@ -392,14 +392,14 @@ namespace zalreLix.Backup.Service
                     // give exactly nine fields are ignored.
                     strFTPTokens = strFTPList[lngCount].Replace("\r", "").Replace("\n", "").Split(new string[] { " " }, 9, StringSplitOptions.RemoveEmptyEntries);
 
-                    if (Information.UBound(strFTPTokens, 1) == 8)
+                    if (Information.UBound(strFTPTokens) == 8)
                     {
                         strCurFile = strFTPTokens[8];
 
                         // A leading "d" in the permissions field marks a folder.
                         if (Strings.Left(strFTPTokens[0], 1) == "d")
                         {
-                            if (strCurFile != "." & strCurFile != "..")
+                            if (strCurFile != "." && strCurFile != "..")
                             {
                                 // Recursing first empties the remote folder, so it can be removed
                                 // if the local one is gone.
@@ -446,7 +446,7 @@ namespace zalreLix.Backup.Service
                             return;
                         }
 
-                        ChangeDirectory(Strings.Left(strInDir, Strings.InStrRev(strInDir, "/", -1, CompareMethod.Binary) - 1));
+                        ChangeDirectory(Strings.Left(strInDir, Strings.InStrRev(strInDir, "/") - 1));
 
                         // With the parent made, a second refusal is final: the backup stops rather
                         // than upload into another folder.
