@@ -116,7 +116,6 @@ namespace zalreLix.DueProcess.Service {
             // Stops the timer during a pass so a slow pass cannot overlap the next tick; it is
             // re-enabled below even when the pass fails.
             tmrTimer.Enabled = false;
-            Process prcProcess;
             Process[] arrProcesses;
             System.Xml.XmlDocument xmlDoc;
             string strFilename;
@@ -127,8 +126,7 @@ namespace zalreLix.DueProcess.Service {
                 xmlDoc = new System.Xml.XmlDocument();
                 xmlDoc.Load(strConfigFilename);
                 arrProcesses = Process.GetProcesses();
-                foreach (Process prcProcess_loopVariable in arrProcesses) {
-                    prcProcess = prcProcess_loopVariable;
+                foreach (Process prcProcess in arrProcesses) {
                     // Skips the lowest process ids, which normally belong to system processes
                     // whose modules cannot be read.
                     if (prcProcess.Id > 8) {
@@ -147,14 +145,14 @@ namespace zalreLix.DueProcess.Service {
 
                             if (xnlProcesses.Count > 0) {
                                 intNewPriority = Microsoft.VisualBasic.CompilerServices.Conversions.ToInteger(xnlProcesses[0]["priorityclass"].InnerText);
-                                intCurrentPriority = (int)(prcProcess.PriorityClass);
+                                intCurrentPriority = (int)prcProcess.PriorityClass;
                                 // A priority of zero means the program is ended rather than
                                 // reprioritised.
                                 if (intNewPriority == 0) {
                                     prcProcess.Kill();
                                 } else {
                                     if (intCurrentPriority != intNewPriority) {
-                                        prcProcess.PriorityClass = (ProcessPriorityClass)(intNewPriority);
+                                        prcProcess.PriorityClass = (ProcessPriorityClass)intNewPriority;
                                     }
                                 }
 
@@ -173,7 +171,6 @@ namespace zalreLix.DueProcess.Service {
                     prcDispose.Dispose();
                 }
                 arrProcesses = null;
-                prcProcess = null;
                 xmlDoc = null;
             } catch (Exception) {
             }
